@@ -1,0 +1,25 @@
+''' <summary>
+''' The comparer lstFirmware sorts with: compares the text of column SortColumn, case-insensitive.
+''' Descending reverses the result, and None leaves the order as it is.
+''' </summary>
+Public Class ListViewColumnSorter
+    Implements IComparer
+
+    Private ObjectCompare As New CaseInsensitiveComparer()
+
+    Public Property SortColumn As Integer = 0
+    Public Property Order As SortOrder = SortOrder.None
+
+    Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+        Dim listviewX As ListViewItem = CType(x, ListViewItem)
+        Dim listviewY As ListViewItem = CType(y, ListViewItem)
+        Dim compareResult As Integer = ObjectCompare.Compare(listviewX.SubItems(SortColumn).Text, listviewY.SubItems(SortColumn).Text)
+        If Order = SortOrder.Ascending Then
+            Return compareResult
+        ElseIf Order = SortOrder.Descending Then
+            Return -compareResult
+        Else
+            Return 0
+        End If
+    End Function
+End Class
