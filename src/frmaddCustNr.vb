@@ -201,8 +201,9 @@ Public Class frmaddCustNr
         End If
         myReader.Close()
         mySQLConn.Close()
-        ' Hiding keeps the form instance, so the caller can still read Added.
-        Me.Hide()
+        ' Closing a modal dialog keeps the form instance, so the caller can still read Added. Hide
+        ' would leave the main window disabled under Mono.
+        Me.Close()
     End Sub
 
 

@@ -45,6 +45,7 @@ Public Module Harness
             p.SetValue(XperiaUpdateChecker.My.MyProject.Forms, Nothing)
         Next
         modMain.adminmode = False
+        modMain.Struct_sshServer = Nothing
         Seen.Clear()
         Answer = Nothing
     End Sub
@@ -62,7 +63,7 @@ Public Module Harness
         End Using
     End Function
 
-    ''' <summary>Starts the main window as the program does and waits until its Shown has run.</summary>
+    ''' <summary>Starts the main window as the program does and waits until its Shown has run; Seen then starts empty.</summary>
     Public Function StartMain() As frmMain
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If watcher Is Nothing Then
@@ -74,6 +75,7 @@ Public Module Harness
         AddHandler f.Shown, Sub() shown = True
         f.Show()
         WaitFor(Function() shown)
+        Seen.Clear()
         Return f
     End Function
 
@@ -101,21 +103,29 @@ Public Module Harness
         Return f.Text & ": " & If(text Is Nothing, f.Name, text.GetValue(f))
     End Function
 
+    ''' <summary>
+    ''' Hands the topmost modal dialog to the test's Answer, else records and closes it. An answer
+    ''' that opens a further dialog does so through Later, so that this thread is free for it.
+    ''' </summary>
     Private Sub Watch()
         Do
             Thread.Sleep(150)
             Try
-                For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                    If f.Visible AndAlso f.Modal Then
-                        f.Invoke(Sub()
-                                     If Answer IsNot Nothing AndAlso Answer(f) Then Exit Sub
-                                     Seen.Add(Describe(f))
-                                     f.Close()
-                                 End Sub)
-                    End If
-                Next
+                Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso o.Modal)
+                If f IsNot Nothing Then
+                    f.Invoke(Sub()
+                                 If Answer IsNot Nothing AndAlso Answer(f) Then Exit Sub
+                                 Seen.Add(Describe(f))
+                                 f.Close()
+                             End Sub)
+                End If
             Catch ex As Exception
             End Try
         Loop
+    End Sub
+
+    ''' <summary>Runs an action on the dialog's thread once the current answer has returned.</summary>
+    Public Sub Later(ByVal f As Form, ByVal action As Action)
+        f.BeginInvoke(action)
     End Sub
 End Module

@@ -1,0 +1,136 @@
+''' <summary>
+''' Check for updates, Check favourite updates, favourites and Add customization number, against
+''' MariaDB and the update-server stand-in.
+''' </summary>
+Public Class CheckTests
+    Implements IDisposable
+
+    Private main As frmMain
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If main IsNot Nothing Then main.Close()
+    End Sub
+
+    ''' <summary>Presses a check button, says Yes to the check-all warning and waits for "Done!".</summary>
+    Private Sub Check(ByVal button As Button)
+        Answer = Function(f) Describe(f).Contains("Are you really sure") AndAlso Click(f, DialogResult.Yes)
+        button.PerformClick()
+        WaitFor(Function() Seen.Contains("XperiaUpdateChecker: Done!"))
+        Seen.Clear()
+    End Sub
+
+    ''' <summary>Version and Build of each row, keyed by customization number.</summary>
+    Private Function Results() As Dictionary(Of String, String)
+        Return main.lstFirmware.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(2).Text, Function(i) i.SubItems(3).Text & "/" & i.SubItems(4).Text)
+    End Function
+
+    Private Sub ToggleFavourite(ByVal custnr As String)
+        main.lstFirmware.SelectedItems.Clear()
+        main.lstFirmware.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(2).Text = custnr).Selected = True
+        main.MytextToolStripMenuItem.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub CheckForUpdatesFillsVersionAndBuildCachesThemAndWritesAStatistic()
+        Reset()
+        main = StartMain()
+        Check(main.cmdCheck)
+        Assert.Equal("15.3.A.1.17/R3B", Results()("1270-1234"))
+        Assert.Equal("15.3.A.1.14/R5A", Results()("1271-5678"))
+        Assert.Equal("?/", Results()("1272-0000"))
+        Assert.Equal("15.3.A.1.17 R3B 1", Query("SELECT CONCAT(lastversion,' ',custbuild,' ',lastcheck IS NOT NULL AND lasterror IS NULL) FROM xperiadata WHERE custnr='1270-1234'"))
+        Assert.Equal("C2105 1.0.0.0 -", Query("SELECT CONCAT_WS(' ',device,version,IFNULL(partialscan,'-')) FROM xperiastatistik"))
+    End Sub
+
+    <Fact>
+    Public Sub FavouritesAreKeptInFavXmlAndOnlyTheyAreChecked()
+        Reset()
+        main = StartMain()
+        main.cmdFav.PerformClick()
+        Assert.Contains("No favourites has been set", Seen.Single())
+        ToggleFavourite("1271-5678")
+        ToggleFavourite("1272-0000")
+        ToggleFavourite("1272-0000")
+        Assert.Equal("<device device=""C2105"" cust=""1271-5678"">device</device>", Xml.Linq.XDocument.Load("fav.xml").Root.Elements().Single().ToString())
+        main.cmbDevice.Text = "C6603 (Xperia Z)"
+        main.cmbDevice.Text = "C2105 (Xperia L)"
+        Assert.Equal({-1, 0, -1}, main.lstFirmware.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
+        Check(main.cmdFav)
+        Assert.Equal({"/", "15.3.A.1.14/R5A", "/"}, Results().Values)
+        Assert.Equal(1, Query("SELECT partialscan FROM xperiastatistik"))
+    End Sub
+
+    <Fact>
+    Public Sub AddCustomizationNumberChecksItAddsTheRowsAndRefusesDuplicatesAndEmptyFields()
+        Reset()
+        main = StartMain()
+        Dim fill As Action(Of String, String) =
+            Sub(branding, custnr)
+                Answer = Function(f)
+                             If f.Name <> "frmaddCustNr" Then Return False
+                             Answer = Nothing
+                             Dim a As frmaddCustNr = f
+                             a.txtCountry.Text = "Austria"
+                             a.txtBranding.Text = branding
+                             a.txtCustnr.Text = custnr
+                             Later(a, Sub()
+                                          If branding = "" Then a.Button2.PerformClick()
+                                          a.Button1.PerformClick()
+                                          If a.Visible Then a.Close()
+                                      End Sub)
+                             Return True
+                         End Function
+                main.cmdAddcust.PerformClick()
+                WaitFor(Function() main.Enabled)
+            End Sub
+        fill("", "12811111")
+        Assert.Contains("If no checking-URL is specified", Seen(0))
+        Assert.Equal({"XperiaUpdateChecker: Please enter a valid branding!"}, Seen.Skip(1))
+        Assert.False(File.Exists("tempfile.xml"))
+        Seen.Clear()
+        fill("Drei", "12811111")
+        Assert.Equal({"XperiaUpdateChecker: The following version has been detected: 15.1.C.2.8"}, Seen)
+        Assert.Equal("Austria/Drei", main.lstFirmware.Items.Cast(Of ListViewItem).Where(Function(i) i.SubItems(2).Text = "1281-1111").Select(Function(i) i.Text & "/" & i.SubItems(1).Text).Single())
+        Seen.Clear()
+        fill("Drei", "12811111")
+        Assert.Equal("XperiaUpdateChecker: Customization number already exists...", Seen.Last())
+        Assert.Equal(1L, Query("SELECT COUNT(*) FROM xperiadata WHERE custnr='1281-1111' AND active=1"))
+    End Sub
+
+    <Fact>
+    Public Sub RecentResultsComeFromTheCacheOlderOnesFromTheServer()
+        Reset("UPDATE xperiadata SET lastcheck=UTC_TIMESTAMP() - INTERVAL 10 MINUTE, lastversion='cached', custbuild='C1' WHERE custnr='1270-1234'",
+              "UPDATE xperiadata SET lastcheck=UTC_TIMESTAMP() - INTERVAL 2 HOUR, lastversion='old', custbuild='O1' WHERE custnr='1271-5678'")
+        CommandLine("NOSTAT")
+        main = StartMain()
+        Check(main.cmdCheck)
+        Assert.Equal("cached/C1", Results()("1270-1234"))
+        Assert.Equal("15.3.A.1.14/R5A", Results()("1271-5678"))
+        Assert.Equal(0L, Query("SELECT COUNT(*) FROM xperiastatistik"))
+    End Sub
+
+    <Fact>
+    Public Sub FailuresStampTheStreakAndDeactivateARowPastMaximumErrorDays()
+        Reset("UPDATE xperiadata SET custnr='9000-0001', lasterror=UTC_TIMESTAMP() - INTERVAL 8 DAY WHERE custnr='1270-1234'",
+              "UPDATE xperiadata SET custnr='9000-0002', lasterror=UTC_TIMESTAMP() - INTERVAL 2 DAY WHERE custnr='1271-5678'")
+        main = StartMain()
+        Check(main.cmdCheck)
+        Assert.Equal("1 0 1", Query("SELECT GROUP_CONCAT(active ORDER BY custnr SEPARATOR ' ') FROM xperiadata WHERE device=1"))
+        Assert.Equal(2L, Query("SELECT ROUND(TIMESTAMPDIFF(HOUR, lasterror, UTC_TIMESTAMP()) / 24) FROM xperiadata WHERE custnr='9000-0002'"))
+        Assert.Equal(0L, Query("SELECT TIMESTAMPDIFF(MINUTE, lasterror, UTC_TIMESTAMP()) FROM xperiadata WHERE custnr='1272-0000'"))
+        main.cmbDevice.Text = "C6603 (Xperia Z)"
+        main.cmbDevice.Text = "C2105 (Xperia L)"
+        Assert.Equal({"1272-0000", "9000-0002"}, Results().Keys.OrderBy(Function(k) k))
+    End Sub
+
+    <Fact>
+    Public Sub RepeatedChecksAreThrottled()
+        Reset("UPDATE xperiasettings SET setting='15' WHERE settingname='minutestorecheck'")
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\XUC", "lastcheck", Now.AddMinutes(-10.4))
+        main = StartMain()
+        main.cmdCheck.PerformClick()
+        Answer = Nothing
+        Assert.Equal({"XperiaUpdateChecker: Checking is only allowed every 15 minutes!" & vbCrLf & "There are 4 minutes left..."}, Seen.Skip(1))
+        Assert.Equal(0L, Query("SELECT COUNT(*) FROM xperiastatistik"))
+    End Sub
+End Class
