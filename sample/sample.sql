@@ -9,6 +9,7 @@ INSERT INTO xperiaurl (url) VALUES ('http://127.0.0.1:8090/fuas/check?model=C210
 INSERT INTO xperiacountry (country) VALUES ('Germany'),('United Kingdom');
 INSERT INTO xperiabranding (branding) VALUES ('Generic'),('Vodafone');
 INSERT INTO xperiadata (device, country, branding, custnr, url) VALUES (1,1,1,'1270-1234',1),(1,2,2,'1271-5678',1),(1,2,1,'1272-0000',1),(2,1,1,'1290-0001',1);
+INSERT INTO xperiadatafiles VALUES ('C6603','http://127.0.0.1:8090/C6603.csv','2024-06-01',1,0);
 INSERT INTO xperiastartuptips (tip) VALUES ('Right-click a row and choose Set/unset favourite to check only your favourites.');
 INSERT INTO xperiaxdalink VALUES (1,'https://forum.example/xperia-l');
 INSERT INTO xperialinks VALUES ('Flash tool','https://tools.example/flashtool');

@@ -169,7 +169,12 @@ Public Class frmMain
                     End If
                     listitem.SubItems.Add(myString(1))
                     listitem.SubItems.Add(myString(2))
+                    ' The same sub-items as fillListDB (version, build, ID, url), so cmdCheck_Click
+                    ' can copy them; a CSV row has no ID, and its url is the file's check URL.
                     listitem.SubItems.Add("")
+                    listitem.SubItems.Add("")
+                    listitem.SubItems.Add("")
+                    listitem.SubItems.Add(currDevice.url)
                     lstFirmware.Items.Add(listitem)
                     listitem = Nothing
                     myString = Nothing

@@ -11,19 +11,6 @@ Public Class CheckTests
         If main IsNot Nothing Then main.Close()
     End Sub
 
-    ''' <summary>Presses a check button, says Yes to the check-all warning and waits for "Done!".</summary>
-    Private Sub Check(ByVal button As Button)
-        Answer = Function(f) Describe(f).Contains("Are you really sure") AndAlso Click(f, DialogResult.Yes)
-        button.PerformClick()
-        WaitFor(Function() Seen.Contains("XperiaUpdateChecker: Done!"))
-        Seen.Clear()
-    End Sub
-
-    ''' <summary>Version and Build of each row, keyed by customization number.</summary>
-    Private Function Results() As Dictionary(Of String, String)
-        Return main.lstFirmware.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(2).Text, Function(i) i.SubItems(3).Text & "/" & i.SubItems(4).Text)
-    End Function
-
     Private Sub ToggleFavourite(ByVal custnr As String)
         main.lstFirmware.SelectedItems.Clear()
         main.lstFirmware.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(2).Text = custnr).Selected = True
@@ -35,9 +22,9 @@ Public Class CheckTests
         Reset()
         main = StartMain()
         Check(main.cmdCheck)
-        Assert.Equal("15.3.A.1.17/R3B", Results()("1270-1234"))
-        Assert.Equal("15.3.A.1.14/R5A", Results()("1271-5678"))
-        Assert.Equal("?/", Results()("1272-0000"))
+        Assert.Equal("15.3.A.1.17/R3B", Results(main)("1270-1234"))
+        Assert.Equal("15.3.A.1.14/R5A", Results(main)("1271-5678"))
+        Assert.Equal("?/", Results(main)("1272-0000"))
         Assert.Equal("15.3.A.1.17 R3B 1", Query("SELECT CONCAT(lastversion,' ',custbuild,' ',lastcheck IS NOT NULL AND lasterror IS NULL) FROM xperiadata WHERE custnr='1270-1234'"))
         Assert.Equal("C2105 1.0.0.0 -", Query("SELECT CONCAT_WS(' ',device,version,IFNULL(partialscan,'-')) FROM xperiastatistik"))
     End Sub
@@ -56,7 +43,7 @@ Public Class CheckTests
         main.cmbDevice.Text = "C2105 (Xperia L)"
         Assert.Equal({-1, 0, -1}, main.lstFirmware.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
         Check(main.cmdFav)
-        Assert.Equal({"/", "15.3.A.1.14/R5A", "/"}, Results().Values)
+        Assert.Equal({"/", "15.3.A.1.14/R5A", "/"}, Results(main).Values)
         Assert.Equal(1, Query("SELECT partialscan FROM xperiastatistik"))
     End Sub
 
@@ -104,8 +91,8 @@ Public Class CheckTests
         CommandLine("NOSTAT")
         main = StartMain()
         Check(main.cmdCheck)
-        Assert.Equal("cached/C1", Results()("1270-1234"))
-        Assert.Equal("15.3.A.1.14/R5A", Results()("1271-5678"))
+        Assert.Equal("cached/C1", Results(main)("1270-1234"))
+        Assert.Equal("15.3.A.1.14/R5A", Results(main)("1271-5678"))
         Assert.Equal(0L, Query("SELECT COUNT(*) FROM xperiastatistik"))
     End Sub
 
@@ -120,7 +107,7 @@ Public Class CheckTests
         Assert.Equal(0L, Query("SELECT TIMESTAMPDIFF(MINUTE, lasterror, UTC_TIMESTAMP()) FROM xperiadata WHERE custnr='1272-0000'"))
         main.cmbDevice.Text = "C6603 (Xperia Z)"
         main.cmbDevice.Text = "C2105 (Xperia L)"
-        Assert.Equal({"1272-0000", "9000-0002"}, Results().Keys.OrderBy(Function(k) k))
+        Assert.Equal({"1272-0000", "9000-0002"}, Results(main).Keys.OrderBy(Function(k) k))
     End Sub
 
     <Fact>

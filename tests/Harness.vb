@@ -89,6 +89,19 @@ Public Module Harness
         Assert.True(condition(), "timed out; dialogs seen: " & String.Join(" | ", Seen))
     End Sub
 
+    ''' <summary>Presses a check button, says Yes to the check-all warning and waits for "Done!".</summary>
+    Public Sub Check(ByVal button As Button)
+        Answer = Function(f) Describe(f).Contains("Are you really sure") AndAlso Click(f, DialogResult.Yes)
+        button.PerformClick()
+        WaitFor(Function() Seen.Contains("XperiaUpdateChecker: Done!"))
+        Seen.Clear()
+    End Sub
+
+    ''' <summary>Version and Build of each row, keyed by customization number.</summary>
+    Public Function Results(ByVal main As frmMain) As Dictionary(Of String, String)
+        Return main.lstFirmware.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(2).Text, Function(i) i.SubItems(3).Text & "/" & i.SubItems(4).Text)
+    End Function
+
     ''' <summary>Clicks the button of a message box that carries the given result.</summary>
     Public Function Click(ByVal box As Form, ByVal result As DialogResult) As Boolean
         For Each b As Button In box.Controls.OfType(Of Button)()
