@@ -177,6 +177,7 @@ Partial Class frmMain
         Me.StatisticToolStripMenuItem1.Name = "StatisticToolStripMenuItem1"
         Me.StatisticToolStripMenuItem1.Size = New System.Drawing.Size(148, 22)
         Me.StatisticToolStripMenuItem1.Text = "Statistic"
+        Me.StatisticToolStripMenuItem1.Visible = False
         '
         'AboutToolStripMenuItem2
         '
@@ -190,7 +191,6 @@ Partial Class frmMain
         Me.DebugToolStripMenuItem.Name = "DebugToolStripMenuItem"
         Me.DebugToolStripMenuItem.Size = New System.Drawing.Size(54, 20)
         Me.DebugToolStripMenuItem.Text = "Debug"
-        Me.DebugToolStripMenuItem.Visible = False
         '
         'ChangeFontToolStripMenuItem
         '

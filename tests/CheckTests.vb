@@ -3,13 +3,7 @@
 ''' MariaDB and the update-server stand-in.
 ''' </summary>
 Public Class CheckTests
-    Implements IDisposable
-
-    Private main As frmMain
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If main IsNot Nothing Then main.Close()
-    End Sub
+    Inherits MainWindowTests
 
     Private Sub ToggleFavourite(ByVal custnr As String)
         main.lstFirmware.SelectedItems.Clear()

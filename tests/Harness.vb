@@ -91,7 +91,7 @@ Public Module Harness
 
     ''' <summary>Presses a check button, says Yes to the check-all warning and waits for "Done!".</summary>
     Public Sub Check(ByVal button As Button)
-        Answer = Function(f) Describe(f).Contains("Are you really sure") AndAlso Click(f, DialogResult.Yes)
+        Answer = Function(f) Describe(f).Contains("Are you really sure") AndAlso Click(f, "Yes")
         button.PerformClick()
         WaitFor(Function() Seen.Contains("XperiaUpdateChecker: Done!"))
         Seen.Clear()
@@ -102,12 +102,10 @@ Public Module Harness
         Return main.lstFirmware.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(2).Text, Function(i) i.SubItems(3).Text & "/" & i.SubItems(4).Text)
     End Function
 
-    ''' <summary>Clicks the button of a message box that carries the given result.</summary>
-    Public Function Click(ByVal box As Form, ByVal result As DialogResult) As Boolean
-        For Each b As Button In box.Controls.OfType(Of Button)()
-            If b.DialogResult = result Then b.PerformClick() : Return True
-        Next
-        Return False
+    ''' <summary>Clicks the message box button with the given text (Mono sets no DialogResult on Yes).</summary>
+    Public Function Click(ByVal box As Form, ByVal text As String) As Boolean
+        box.Controls.OfType(Of Button)().First(Function(b) b.Text = text).PerformClick()
+        Return True
     End Function
 
     ''' <summary>Text of a dialog: a message box's message, else its form name.</summary>
@@ -142,3 +140,14 @@ Public Module Harness
         f.BeginInvoke(action)
     End Sub
 End Module
+
+''' <summary>Base of the test classes that start the main window: it is closed after each test.</summary>
+Public MustInherit Class MainWindowTests
+    Implements IDisposable
+
+    Protected main As frmMain
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        If main IsNot Nothing Then main.Close()
+    End Sub
+End Class

@@ -3,14 +3,9 @@
 ''' xperiadatafiles, and the ADMIN imports into the database.
 ''' </summary>
 Public Class OfflineTests
-    Implements IDisposable
+    Inherits MainWindowTests
 
     Private Const Offline As String = "UPDATE xperiasettings SET setting='0' WHERE settingname='dataonline'"
-    Private main As frmMain
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If main IsNot Nothing Then main.Close()
-    End Sub
 
     Private Sub CopySamples()
         For Each csv As String In {"C2105.csv", "C6603.csv"}

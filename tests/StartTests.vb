@@ -2,21 +2,16 @@ Imports System.Reflection
 
 ''' <summary>The start on a direct connection, the column sort, the start-up tips and the update offer.</summary>
 Public Class StartTests
-    Implements IDisposable
-
-    Private main As frmMain
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If main IsNot Nothing Then main.Close()
-    End Sub
+    Inherits MainWindowTests
 
     <Fact>
     Public Sub StartListsDevicesAppliesSettingsAndFillsTheChosenDevice()
-        Reset("UPDATE xperiasettings SET setting='0' WHERE settingname IN ('showfavbutton','debug')")
+        Reset("UPDATE xperiasettings SET setting='0' WHERE settingname IN ('showfavbutton','debug','showstats')")
         main = StartMain()
         Assert.Equal({"C2105 (Xperia L)", "C6603 (Xperia Z)"}, main.cmbDevice.Items.Cast(Of String)())
         Assert.False(main.cmdFav.Visible)
         Assert.False(main.DebugToolStripMenuItem.Available)
+        Assert.False(main.StatisticToolStripMenuItem1.Available)
         Assert.True(main.cmdCheck.Visible)
         Assert.Equal({"1270-1234", "1271-5678", "1272-0000"}, main.lstFirmware.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text))
         main.cmbDevice.Text = "C6603 (Xperia Z)"

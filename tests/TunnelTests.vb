@@ -1,12 +1,6 @@
 ''' <summary>The start through the SSH tunnel (sshd on 127.0.0.1:2222 from sample/servers.sh).</summary>
 Public Class TunnelTests
-    Implements IDisposable
-
-    Private main As frmMain
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If main IsNot Nothing Then main.Close()
-    End Sub
+    Inherits MainWindowTests
 
     <Fact>
     Public Sub StartReadsTheDevicesThroughTheTunnelAndClosingEndsIt()
