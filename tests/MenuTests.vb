@@ -19,14 +19,14 @@ Public Class MenuTests
         Answer = Function(f)
                      If Describe(f).EndsWith("report that link?") Then Return Click(f, "Yes")
                      If Not scripts.ContainsKey(f.Name) Then Return False
-                     If started.Add(f) Then f.BeginInvoke(Sub()
-                                                              Try
-                                                                  scripts(f.Name)(f)
-                                                              Catch ex As Exception
-                                                                  Seen.Add(ex.ToString())
-                                                                  f.Close()
-                                                              End Try
-                                                          End Sub)
+                     If started.Add(f) Then Later(f, Sub()
+                                                        Try
+                                                            scripts(f.Name)(f)
+                                                        Catch ex As Exception
+                                                            Seen.Add(ex.ToString())
+                                                            f.Close()
+                                                        End Try
+                                                    End Sub)
                      Return True
                  End Function
     End Sub
