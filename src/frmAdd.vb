@@ -23,9 +23,10 @@ Public Class frmAdd
             Exit Sub
         End If
 
+        Dim conn As MySqlConnection = Nothing
         Try
             Dim cmd As New MySqlCommand
-            Dim conn As New MySqlConnection(ConnectionString)
+            conn = New MySqlConnection(ConnectionString)
 
 
             Cursor.Current = Cursors.WaitCursor
@@ -49,6 +50,8 @@ Public Class frmAdd
             Me.Close()
         Catch ex As Exception
             MsgBox("Error while adding firmware...")
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
 
     End Sub

@@ -19,9 +19,10 @@ Public Class frmFeedback
             MsgBox("Please enter your feedback....", vbInformation)
             Exit Sub
         End If
+        Dim con As MySqlConnection = Nothing
         Try
             Dim cmd As New MySqlCommand
-            Dim con As New MySqlConnection(ConnectionString)
+            con = New MySqlConnection(ConnectionString)
             Cursor.Current = Cursors.WaitCursor
             con.Open()
             With cmd
@@ -65,6 +66,8 @@ Public Class frmFeedback
             MsgBox("Feedback has been sent...", MsgBoxStyle.Information)
         Catch ex As Exception
             MsgBox("Error while adding feedback..." & vbCr & ex.Message)
+        Finally
+            If con IsNot Nothing Then con.Close()
         End Try
     End Sub
 End Class

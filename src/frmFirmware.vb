@@ -46,6 +46,7 @@ Public Class frmFirmware
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Button2.Enabled = False
         frmAdd.ShowDialog()
+        Button2.Enabled = True
 
     End Sub
 End Class

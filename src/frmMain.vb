@@ -55,10 +55,11 @@ Public Class frmMain
                 End If
             Next
 
+            Dim dbConnection As MySqlConnection = Nothing
             Try
                 Dim cmdMy As New MySqlCommand
                 Dim dr As MySqlDataReader = Nothing
-                Dim dbConnection As New MySqlConnection(ConnectionString)
+                dbConnection = New MySqlConnection(ConnectionString)
                 Cursor.Current = Cursors.WaitCursor
                 dbConnection.Open()
 
@@ -89,6 +90,8 @@ Public Class frmMain
                 frmFirmware.ShowDialog()
             Catch ex As Exception
                 MsgBox("Error while connecting to the database...", MsgBoxStyle.Critical)
+            Finally
+                If dbConnection IsNot Nothing Then dbConnection.Close()
             End Try
         Catch ex As Exception
 
@@ -556,8 +559,8 @@ Public Class frmMain
         Dim mycount As Integer = 0
 
         ' Snapshot of the list rows, taken on the UI thread so the worker never reads controls.
-        ' lvitem holds the row index the result is written back to. This works only while the list
-        ' keeps its order, which is why the device combo and check buttons are disabled below.
+        ' lvitem holds the row the result is written back to, so a sort during the check moves no
+        ' result. The device combo and check buttons are disabled below, so the list is not refilled.
         BGInfoCollection = New Collection
         If sender.name <> "cmdFav" Then
             For Each li As ListViewItem In lstFirmware.Items
@@ -571,7 +574,7 @@ Public Class frmMain
                 myInfo.e6 = li.SubItems(6).Text
                 ' e1..e6 follow the column order set in fillListDB: e5 is the xperiadata ID and e6
                 ' the update URL.
-                myInfo.lvitem = li.Index
+                myInfo.lvitem = li
                 BGInfoCollection.Add(myInfo)
                 myInfo = Nothing
             Next
@@ -587,7 +590,7 @@ Public Class frmMain
                     myInfo.e4 = li.SubItems(4).Text
                     myInfo.e5 = li.SubItems(5).Text
                     myInfo.e6 = li.SubItems(6).Text
-                    myInfo.lvitem = li.Index
+                    myInfo.lvitem = li
                     BGInfoCollection.Add(myInfo)
                     myInfo = Nothing
                 End If
@@ -715,6 +718,7 @@ Public Class frmMain
                 ' An empty myError means no streak is recorded. When maximumerrordays is 0,
                 ' myError is never read, so this overwrites the stamp on every failure.
                 If myError = "" Then
+                    dr.Close()
                     sql = "update xperiadata set lasterror=@lasterror where ID = @id"
                     cmdMy.Parameters.Clear()
                     cmdMy.Parameters.AddWithValue("@lasterror", Date.UtcNow)
@@ -734,7 +738,7 @@ Public Class frmMain
     Private Sub cmbDevice_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDevice.SelectedIndexChanged
         Try
             ' Example: "C2105 (Xperia L)" gives "C2105". Any error here, including text without a
-            ' space, is swallowed and the list is left as it was.
+            ' space, is shown, and the list is left as it was.
             Device = cmbDevice.Text.Substring(0, cmbDevice.Text.IndexOf(" "))
             If dataonline = 0 Then
                 fillList(Device)
@@ -749,7 +753,7 @@ Public Class frmMain
             End Try
         Catch ex As Exception
             Dim mymessage As String = "There was an error reading the device." & vbCr & "Selected device: " & cmbDevice.Text
-
+            MsgBox(mymessage, MsgBoxStyle.Critical)
         End Try
 
 
@@ -1009,15 +1013,16 @@ Public Class frmMain
     End Sub
     ''' <summary>
     ''' Adds one Tools entry per xperialinks row, with the URL kept in Tag for mnuItem_Clicked. A
-    ''' NULL name or URL throws, and the remaining rows are then skipped.
+    ''' NULL name or URL throws, and the remaining rows are then skipped; the connection is still closed.
     ''' </summary>
     Sub readToolsMenu()
         Dim cmdMy As New MySqlCommand
         Dim dr As MySqlDataReader = Nothing
+        Dim dbConnection As MySqlConnection = Nothing
         Try
 
 
-            Dim dbConnection As New MySqlConnection(ConnectionString)
+            dbConnection = New MySqlConnection(ConnectionString)
             Cursor.Current = Cursors.WaitCursor
             dbConnection.Open()
             cmdMy.Connection = dbConnection
@@ -1041,6 +1046,8 @@ Public Class frmMain
             dbConnection.Close()
         Catch ex As Exception
 
+        Finally
+            If dbConnection IsNot Nothing Then dbConnection.Close()
         End Try
 
     End Sub
@@ -1180,18 +1187,18 @@ Public Class frmMain
     End Sub
     ''' <summary>
     ''' Invoke blocks the worker until the UI thread has written the cells. Sub-items 3 and 4 are
-    ''' the Version and Build columns.
+    ''' the Version and Build columns of the row, wherever a sort has moved it.
     ''' </summary>
-    Private Sub SetLabelText_ThreadSafe(ByVal ListView As System.Windows.Forms.ListView, ByVal nr As Integer, ByVal text1 As String, ByVal text2 As String)
+    Private Sub SetLabelText_ThreadSafe(ByVal ListView As System.Windows.Forms.ListView, ByVal item As ListViewItem, ByVal text1 As String, ByVal text2 As String)
         If ListView.InvokeRequired Then
             Dim Delegate_SetLabelText As New SetLabelText_Delegate(AddressOf SetLabelText_ThreadSafe)
-            Me.Invoke(Delegate_SetLabelText, New Object() {ListView, nr, text1, text2})
+            Me.Invoke(Delegate_SetLabelText, New Object() {ListView, item, text1, text2})
         Else
-            ListView.Items.Item(nr).SubItems.Item(3).Text = text1
-            ListView.Items.Item(nr).SubItems.Item(4).Text = text2
+            item.SubItems.Item(3).Text = text1
+            item.SubItems.Item(4).Text = text2
         End If
     End Sub
-    Public Delegate Sub SetLabelText_Delegate(ByVal ListView As System.Windows.Forms.ListView, ByVal nr As Integer, ByVal text1 As String, ByVal text2 As String)
+    Public Delegate Sub SetLabelText_Delegate(ByVal ListView As System.Windows.Forms.ListView, ByVal item As ListViewItem, ByVal text1 As String, ByVal text2 As String)
     Private Sub BackgroundWorker1_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
 
         ProgressBar1.Value = e.ProgressPercentage
@@ -1205,7 +1212,12 @@ Public Class frmMain
         cmdCheck.Enabled = True
         cmdFav.Enabled = True
         ProgressBar1.Visible = False
-        MsgBox("Done!")
+        ' A check that stopped on an error is not reported as done.
+        If e.Error IsNot Nothing Then
+            MsgBox("Error while checking for updates..." & vbCr & e.Error.Message, MsgBoxStyle.Critical)
+        Else
+            MsgBox("Done!")
+        End If
 
     End Sub
 

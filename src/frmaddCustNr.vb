@@ -83,127 +83,135 @@ Public Class frmaddCustNr
 
         ' The database is opened only after the version check succeeded.
         mySQLConn = New MySqlConnection(modMain.ConnectionString)
-        Cursor.Current = Cursors.WaitCursor
-        mySQLConn.Open()
-        mySQlComm.Connection = mySQLConn
+        Try
+            Cursor.Current = Cursors.WaitCursor
+            mySQLConn.Open()
+            mySQlComm.Connection = mySQLConn
 
-        ' Each of url, device, country and branding is looked up, then inserted if missing, to get
-        ' its ID. The reader is closed before the command is reused, because a connection allows
-        ' only one open reader.
-        mySQlComm.CommandText = "select * from xperiaurl where url=@url"
-        mySQlComm.Parameters.Clear()
-        mySQlComm.Parameters.AddWithValue("@url", url)
-        myReader = mySQlComm.ExecuteReader
-        If myReader.HasRows = True Then
-            myReader.Read()
-            urlid = CInt(myReader.Item("ID"))
-        Else
-            myReader.Close()
-            mySQlComm.CommandText = "insert xperiaurl set url=@url,useradded=@useradded"
+            ' Each of url, device, country and branding is looked up, then inserted if missing, to get
+            ' its ID. The reader is closed before the command is reused, because a connection allows
+            ' only one open reader.
+            mySQlComm.CommandText = "select * from xperiaurl where url=@url"
             mySQlComm.Parameters.Clear()
-            mySQlComm.Parameters.AddWithValue("@url", txtUrl.Text.Trim)
-            mySQlComm.Parameters.AddWithValue("@useradded", 1)
-            mySQlComm.ExecuteNonQuery()
-            ' LAST_INSERT_ID is per connection, so it must run on this same connection. The query
-            ' returns one identical row per table row, and only the first is read.
-            mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiaurl"
+            mySQlComm.Parameters.AddWithValue("@url", url)
             myReader = mySQlComm.ExecuteReader
-            myReader.Read()
-            urlid = CInt(myReader.Item(0))
-        End If
-        myReader.Close()
-
-
-        mySQlComm.CommandText = "select * from xperiadevice where device=@device"
-        mySQlComm.Parameters.Clear()
-        mySQlComm.Parameters.AddWithValue("@device", currDevice.deviceid)
-        myReader = mySQlComm.ExecuteReader
-        If myReader.HasRows = True Then
-            myReader.Read()
-            deviceid = CInt(myReader.Item("ID"))
-        Else
+            If myReader.HasRows = True Then
+                myReader.Read()
+                urlid = CInt(myReader.Item("ID"))
+            Else
+                myReader.Close()
+                mySQlComm.CommandText = "insert xperiaurl set url=@url,useradded=@useradded"
+                mySQlComm.Parameters.Clear()
+                mySQlComm.Parameters.AddWithValue("@url", txtUrl.Text.Trim)
+                mySQlComm.Parameters.AddWithValue("@useradded", 1)
+                mySQlComm.ExecuteNonQuery()
+                ' LAST_INSERT_ID is per connection, so it must run on this same connection. The query
+                ' returns one identical row per table row, and only the first is read.
+                mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiaurl"
+                myReader = mySQlComm.ExecuteReader
+                myReader.Read()
+                urlid = CInt(myReader.Item(0))
+            End If
             myReader.Close()
-            mySQlComm.CommandText = "insert xperiadevice set device=@device"
+
+
+            mySQlComm.CommandText = "select * from xperiadevice where device=@device"
             mySQlComm.Parameters.Clear()
             mySQlComm.Parameters.AddWithValue("@device", currDevice.deviceid)
-            mySQlComm.ExecuteNonQuery()
-            mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiadevice"
             myReader = mySQlComm.ExecuteReader
-            myReader.Read()
-            deviceid = CInt(myReader.Item(0))
-        End If
-        myReader.Close()
-
-
-        mySQlComm.CommandText = "select * from xperiacountry where country=@country"
-        mySQlComm.Parameters.Clear()
-        mySQlComm.Parameters.AddWithValue("@country", txtCountry.Text)
-        myReader = mySQlComm.ExecuteReader
-        If myReader.HasRows = True Then
-            myReader.Read()
-            countryid = CInt(myReader.Item("ID"))
-        Else
+            If myReader.HasRows = True Then
+                myReader.Read()
+                deviceid = CInt(myReader.Item("ID"))
+            Else
+                myReader.Close()
+                mySQlComm.CommandText = "insert xperiadevice set device=@device"
+                mySQlComm.Parameters.Clear()
+                mySQlComm.Parameters.AddWithValue("@device", currDevice.deviceid)
+                mySQlComm.ExecuteNonQuery()
+                mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiadevice"
+                myReader = mySQlComm.ExecuteReader
+                myReader.Read()
+                deviceid = CInt(myReader.Item(0))
+            End If
             myReader.Close()
-            mySQlComm.CommandText = "insert xperiacountry set country=@country"
+
+
+            mySQlComm.CommandText = "select * from xperiacountry where country=@country"
             mySQlComm.Parameters.Clear()
             mySQlComm.Parameters.AddWithValue("@country", txtCountry.Text.Trim)
-            mySQlComm.ExecuteNonQuery()
-            mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiacountry"
             myReader = mySQlComm.ExecuteReader
-            myReader.Read()
-            countryid = CInt(myReader.Item(0))
-        End If
-        myReader.Close()
-
-        mySQlComm.CommandText = "select * from xperiabranding where branding=@branding"
-        mySQlComm.Parameters.Clear()
-        mySQlComm.Parameters.AddWithValue("@branding", txtBranding.Text)
-        myReader = mySQlComm.ExecuteReader
-        If myReader.HasRows = True Then
-            myReader.Read()
-            brandingid = CInt(myReader.Item("ID"))
-        Else
+            If myReader.HasRows = True Then
+                myReader.Read()
+                countryid = CInt(myReader.Item("ID"))
+            Else
+                myReader.Close()
+                mySQlComm.CommandText = "insert xperiacountry set country=@country"
+                mySQlComm.Parameters.Clear()
+                mySQlComm.Parameters.AddWithValue("@country", txtCountry.Text.Trim)
+                mySQlComm.ExecuteNonQuery()
+                mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiacountry"
+                myReader = mySQlComm.ExecuteReader
+                myReader.Read()
+                countryid = CInt(myReader.Item(0))
+            End If
             myReader.Close()
-            mySQlComm.CommandText = "insert xperiabranding set branding=@branding"
+
+            mySQlComm.CommandText = "select * from xperiabranding where branding=@branding"
             mySQlComm.Parameters.Clear()
             mySQlComm.Parameters.AddWithValue("@branding", txtBranding.Text.Trim)
-            mySQlComm.ExecuteNonQuery()
-            mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiabranding"
             myReader = mySQlComm.ExecuteReader
-            myReader.Read()
-            brandingid = CInt(myReader.Item(0))
-        End If
-        myReader.Close()
-
-        ' Only active rows with the same device name and number count as duplicates. The number
-        ' keeps its literal dash, e.g. "1234-5678".
-        mySQlComm.CommandText = "select * from xperiadata inner join xperiadevice on xperiadata.device = xperiadevice.id where (xperiadevice.device =@device AND custnr=@custnr AND active=1)"
-        mySQlComm.Parameters.Clear()
-        mySQlComm.Parameters.AddWithValue("@device", currDevice.deviceid)
-        mySQlComm.Parameters.AddWithValue("@custnr", txtCustnr.Text)
-        myReader = mySQlComm.ExecuteReader
-        If myReader.HasRows = True Then
-            ' The lookup rows inserted above stay in place even when no data row is added.
-            MsgBox("Customization number already exists...", MsgBoxStyle.Information)
-            Added = False
-        Else
+            If myReader.HasRows = True Then
+                myReader.Read()
+                brandingid = CInt(myReader.Item("ID"))
+            Else
+                myReader.Close()
+                mySQlComm.CommandText = "insert xperiabranding set branding=@branding"
+                mySQlComm.Parameters.Clear()
+                mySQlComm.Parameters.AddWithValue("@branding", txtBranding.Text.Trim)
+                mySQlComm.ExecuteNonQuery()
+                mySQlComm.CommandText = "SELECT LAST_INSERT_ID() from xperiabranding"
+                myReader = mySQlComm.ExecuteReader
+                myReader.Read()
+                brandingid = CInt(myReader.Item(0))
+            End If
             myReader.Close()
-            mySQlComm.CommandText = "insert xperiadata set device=@device, country=@country, branding=@branding,custnr=@custnr,url=@url, useradded=@useradded"
+
+            ' Only active rows with the same device name and number count as duplicates. The number
+            ' keeps its literal dash, e.g. "1234-5678".
+            mySQlComm.CommandText = "select * from xperiadata inner join xperiadevice on xperiadata.device = xperiadevice.id where (xperiadevice.device =@device AND custnr=@custnr AND active=1)"
             mySQlComm.Parameters.Clear()
-            mySQlComm.Parameters.AddWithValue("@device", deviceid)
-            mySQlComm.Parameters.AddWithValue("@country", countryid)
-            mySQlComm.Parameters.AddWithValue("@branding", brandingid)
-            mySQlComm.Parameters.AddWithValue("@custnr", txtCustnr.Text.Trim)
-            mySQlComm.Parameters.AddWithValue("@url", urlid)
-            mySQlComm.Parameters.AddWithValue("@useradded", 1)
-            mySQlComm.ExecuteNonQuery()
-            Added = True
-        End If
-        myReader.Close()
-        mySQLConn.Close()
-        ' Closing a modal dialog keeps the form instance, so the caller can still read Added. Hide
-        ' would leave the main window disabled under Mono.
-        Me.Close()
+            mySQlComm.Parameters.AddWithValue("@device", currDevice.deviceid)
+            mySQlComm.Parameters.AddWithValue("@custnr", txtCustnr.Text)
+            myReader = mySQlComm.ExecuteReader
+            If myReader.HasRows = True Then
+                ' The lookup rows inserted above stay in place even when no data row is added.
+                MsgBox("Customization number already exists...", MsgBoxStyle.Information)
+                Added = False
+            Else
+                myReader.Close()
+                mySQlComm.CommandText = "insert xperiadata set device=@device, country=@country, branding=@branding,custnr=@custnr,url=@url, useradded=@useradded"
+                mySQlComm.Parameters.Clear()
+                mySQlComm.Parameters.AddWithValue("@device", deviceid)
+                mySQlComm.Parameters.AddWithValue("@country", countryid)
+                mySQlComm.Parameters.AddWithValue("@branding", brandingid)
+                mySQlComm.Parameters.AddWithValue("@custnr", txtCustnr.Text.Trim)
+                mySQlComm.Parameters.AddWithValue("@url", urlid)
+                mySQlComm.Parameters.AddWithValue("@useradded", 1)
+                mySQlComm.ExecuteNonQuery()
+                Added = True
+            End If
+            myReader.Close()
+            mySQLConn.Close()
+            ' Closing a modal dialog keeps the form instance, so the caller can still read Added. Hide
+            ' would leave the main window disabled under Mono.
+            Me.Close()
+        Catch ex As Exception
+            ' The form stays open with its input; Added stays False.
+            MsgBox("Error while adding to the database...", MsgBoxStyle.Critical)
+        Finally
+            ' Closing the connection closes a reader left open by the failure too.
+            mySQLConn.Close()
+        End Try
     End Sub
 
 

@@ -94,7 +94,7 @@ Module modMain
         Public e7 As String
         Public e8 As String
         Public e9 As String
-        Public lvitem As Integer
+        Public lvitem As ListViewItem
     End Structure
 
     Public Struct_mySqlServer As mySQLServer
@@ -172,6 +172,8 @@ Module modMain
             End If
 
         Catch ex As Exception
+        Finally
+            If MysqlConn IsNot Nothing Then MysqlConn.Close()
         End Try
 
     End Sub
@@ -306,8 +308,8 @@ Module modMain
 
             End Try
 
-            frmInformation.ShowDialog()
             frmInformation.DataGridView1.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders
+            frmInformation.ShowDialog()
 
         Catch ex As Exception
             MsgBox("Error while connecting to the database...", MsgBoxStyle.Critical)
@@ -406,15 +408,17 @@ Module modMain
     ''' <summary>
     ''' Loads each setting by name into the module globals, one query per name. If a query fails
     ''' part way, the settings read so far are updated and the rest stay unchanged. The message then
-    ''' shows host, database and port with the error; login and password are left out.
+    ''' shows host, database and port with the error; login and password are left out. The
+    ''' connection is closed either way.
     ''' </summary>
     Public Sub getSettings()
+        Dim MysqlConn As MySqlConnection = Nothing
 
         Try
 
             Dim MysqlCMD As New MySqlCommand
             Dim MysqlRDR As MySqlDataReader = Nothing
-            Dim MysqlConn As MySqlConnection = New MySqlConnection(ConnectionString)
+            MysqlConn = New MySqlConnection(ConnectionString)
             Cursor.Current = Cursors.WaitCursor
             MysqlConn.Open()
             MysqlCMD.Connection = MysqlConn
@@ -581,6 +585,8 @@ Module modMain
             msg = msg & ex.Message
 
             MsgBox(msg)
+        Finally
+            If MysqlConn IsNot Nothing Then MysqlConn.Close()
         End Try
     End Sub
     Sub startupInfo()
@@ -716,7 +722,7 @@ Module modMain
                 'COUNTRY
                 cmd.CommandText = "select * from xperiacountry where country=@country"
                 cmd.Parameters.Clear()
-                cmd.Parameters.AddWithValue("@country", mySplit(0))
+                cmd.Parameters.AddWithValue("@country", mySplit(0).Trim)
                 rdr = cmd.ExecuteReader
                 If rdr.HasRows Then
                     rdr.Read()
@@ -737,7 +743,7 @@ Module modMain
                 'BRANDING
                 cmd.CommandText = "select * from xperiabranding where branding=@branding"
                 cmd.Parameters.Clear()
-                cmd.Parameters.AddWithValue("@branding", mySplit(1))
+                cmd.Parameters.AddWithValue("@branding", mySplit(1).Trim)
                 rdr = cmd.ExecuteReader
                 If rdr.HasRows Then
                     rdr.Read()
@@ -758,7 +764,7 @@ Module modMain
                 ' branding and url follow the file. fillXperiaData leaves such rows as they are.
                 cmd.CommandText = "select * from xperiadata where (device =" & deviceid.ToString & " AND custnr=@custnr)"
                 cmd.Parameters.Clear()
-                cmd.Parameters.AddWithValue("@custnr", mySplit(2))
+                cmd.Parameters.AddWithValue("@custnr", mySplit(2).Trim)
                 rdr = cmd.ExecuteReader
                 If rdr.HasRows Then
 
@@ -866,7 +872,7 @@ Module modMain
                     'COUNTRY
                     cmd.CommandText = "select * from xperiacountry where country=@country"
                     cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("@country", mySplit(0))
+                    cmd.Parameters.AddWithValue("@country", mySplit(0).Trim)
                     rdr = cmd.ExecuteReader
                     If rdr.HasRows Then
                         rdr.Read()
@@ -887,7 +893,7 @@ Module modMain
                     'BRANDING
                     cmd.CommandText = "select * from xperiabranding where branding=@branding"
                     cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("@branding", mySplit(1))
+                    cmd.Parameters.AddWithValue("@branding", mySplit(1).Trim)
                     rdr = cmd.ExecuteReader
                     If rdr.HasRows Then
                         rdr.Read()
@@ -908,7 +914,7 @@ Module modMain
                     cmd.CommandText = "select * from xperiadata where (device =@device AND custnr=@custnr)"
                     cmd.Parameters.Clear()
                     cmd.Parameters.AddWithValue("@device", deviceid)
-                    cmd.Parameters.AddWithValue("@custnr", mySplit(2))
+                    cmd.Parameters.AddWithValue("@custnr", mySplit(2).Trim)
                     rdr = cmd.ExecuteReader
                     ' The empty Then branch keeps a matching row unchanged.
                     If rdr.HasRows Then
@@ -949,6 +955,7 @@ Module modMain
         While Not sr.EndOfStream
             myData.data.Add(sr.ReadLine())
         End While
+        sr.Close()
         Return myData
     End Function
     Public Sub createConnectionString(ByVal myString As String)
@@ -990,14 +997,15 @@ Module modMain
         ' the same port number it forwards to.
         Struct_sshServer.localport = CInt(ctant(9))
 
-        ' This string has no Port, so Connector/NET uses its default 3306. The direct string above
-        ' takes the port from field 5.
+        ' This string takes the local end of the tunnel, field 9, as its Port. The direct string
+        ' above takes the port from field 5.
         ConnectionString = "server=" & _
                               Struct_mySqlServer.host & ";User Id=" & _
                               Struct_mySqlServer.login & ";Password=" & _
                               Struct_mySqlServer.password & ";database=" & _
                               Struct_mySqlServer.database & ";" & _
-                              "Persist Security Info=True"
+                              "Persist Security Info=True; Port=" & _
+                              Struct_sshServer.localport.ToString
 
 
     End Sub

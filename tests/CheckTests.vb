@@ -15,7 +15,19 @@ Public Class CheckTests
     Public Sub CheckForUpdatesFillsVersionAndBuildCachesThemAndWritesAStatistic()
         Reset()
         main = StartMain()
+        ' A sort by customization number, descending, while the check runs: each result still
+        ' lands on its own row.
+        Dim sortOnce As Boolean = True
+        AddHandler main.BackgroundWorker1.ProgressChanged,
+            Sub()
+                If Not sortOnce Then Exit Sub
+                sortOnce = False
+                Dim onColumnClick As Reflection.MethodInfo = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                onColumnClick.Invoke(main.lstFirmware, {New ColumnClickEventArgs(2)})
+                onColumnClick.Invoke(main.lstFirmware, {New ColumnClickEventArgs(2)})
+            End Sub
         Check(main.cmdCheck)
+        Assert.Equal({"1272-0000", "1271-5678", "1270-1234"}, Results(main).Keys)
         Assert.Equal("15.3.A.1.17/R3B", Results(main)("1270-1234"))
         Assert.Equal("15.3.A.1.14/R5A", Results(main)("1271-5678"))
         Assert.Equal("?/", Results(main)("1272-0000"))
@@ -76,6 +88,10 @@ Public Class CheckTests
         fill("Drei", "12811111")
         Assert.Equal("XperiaUpdateChecker: Customization number already exists...", Seen.Last())
         Assert.Equal(1L, Query("SELECT COUNT(*) FROM xperiadata WHERE custnr='1281-1111' AND active=1"))
+        Seen.Clear()
+        fill(New String("x"c, 200), "12811111")
+        Assert.Equal("XperiaUpdateChecker: Error while adding to the database...", Seen.Last())
+        Assert.Equal(0L, Query("SELECT COUNT(*) FROM xperiabranding WHERE branding LIKE 'xxx%'"))
     End Sub
 
     <Fact>

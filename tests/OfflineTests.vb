@@ -23,6 +23,8 @@ Public Class OfflineTests
         CopySamples()
         main = StartMain()
         Assert.Equal({"C2105 (Xperia L)", "C6603 (Xperia Z)"}, main.cmbDevice.Items.Cast(Of String)())
+        ' The lists were read and let go: they can be written again while the program runs.
+        File.AppendAllText("C2105.csv", "")
         Check(main.cmdCheck)
         Assert.Equal({"15.3.A.1.17/R3B", "15.3.A.1.14/R5A", "?/"}, Results(main).Values)
         main.cmbDevice.Text = "C6603 (Xperia Z)"
@@ -60,7 +62,7 @@ Public Class OfflineTests
     Public Sub CsvImportAddsNewLinesUpdatesExistingPairsAndCancelChangesNothing()
         Reset()
         CommandLine("ADMIN")
-        File.WriteAllText("C2105.csv", "C2105 (Xperia L)" & vbLf & "http://127.0.0.1:8090/fuas/check?model=C2105&cdfid=" & vbLf & "Austria;Drei;1271-5678" & vbLf & "France;Orange;1299-0001" & vbLf)
+        File.WriteAllText("C2105.csv", "C2105 (Xperia L)" & vbLf & "http://127.0.0.1:8090/fuas/check?model=C2105&cdfid=" & vbLf & "Austria;Drei;1271-5678" & vbLf & "France;Orange;1299-0001" & vbLf & " Germany ; Generic ; 1270-1234 " & vbLf)
         main = StartMain()
         Assert.True(main.cmdfilldata.Visible)
         Dim before As String = Rows()
@@ -75,6 +77,7 @@ Public Class OfflineTests
         main.CSVImportToolStripMenuItem.PerformClick()
         Assert.Equal("XperiaUpdateChecker: Import done....", Seen.Last())
         Assert.Equal("C2105/Germany/Generic/1270-1234 C2105/Austria/Drei/1271-5678 C2105/United Kingdom/Generic/1272-0000 C6603/Germany/Generic/1290-0001 C2105/France/Orange/1299-0001", Rows())
+        Assert.Equal(2L, Query("SELECT COUNT(*) FROM xperiacountry c JOIN xperiabranding b WHERE c.country='Germany' AND b.branding IN ('Generic', 'Orange')"))
     End Sub
 
     <Fact>
@@ -82,10 +85,11 @@ Public Class OfflineTests
         Reset(Offline)
         CommandLine("ADMIN")
         CopySamples()
-        File.AppendAllText("C2105.csv", "Austria;Drei;1271-5678" & vbLf & "France;Orange;1299-0001" & vbLf)
+        File.AppendAllText("C2105.csv", "Austria;Drei;1271-5678" & vbLf & "France;Orange;1299-0001" & vbLf & " Germany ; Generic ; 1270-1234 " & vbLf)
         main = StartMain()
         main.cmdfilldata.PerformClick()
         Assert.Equal({"XperiaUpdateChecker: ende"}, Seen)
         Assert.Equal("C2105/Germany/Generic/1270-1234 C2105/United Kingdom/Vodafone/1271-5678 C2105/United Kingdom/Generic/1272-0000 C6603/Germany/Generic/1290-0001 C2105/France/Orange/1299-0001", Rows())
+        Assert.Equal(2L, Query("SELECT COUNT(*) FROM xperiacountry c JOIN xperiabranding b WHERE c.country='Germany' AND b.branding IN ('Generic', 'Orange')"))
     End Sub
 End Class
