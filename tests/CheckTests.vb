@@ -22,9 +22,8 @@ Public Class CheckTests
             Sub()
                 If Not sortOnce Then Exit Sub
                 sortOnce = False
-                Dim onColumnClick As Reflection.MethodInfo = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                onColumnClick.Invoke(main.lstFirmware, {New ColumnClickEventArgs(2)})
-                onColumnClick.Invoke(main.lstFirmware, {New ColumnClickEventArgs(2)})
+                ClickColumn(main, 2)
+                ClickColumn(main, 2)
             End Sub
         Check(main.cmdCheck)
         Assert.Equal({"1272-0000", "1271-5678", "1270-1234"}, Results(main).Keys)

@@ -97,6 +97,11 @@ Public Module Harness
         Seen.Clear()
     End Sub
 
+    ''' <summary>Clicks the list's column header as a user does (the ColumnClick event).</summary>
+    Public Sub ClickColumn(ByVal main As frmMain, ByVal column As Integer)
+        GetType(ListView).GetMethod("OnColumnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.lstFirmware, {New ColumnClickEventArgs(column)})
+    End Sub
+
     ''' <summary>Version and Build of each row, keyed by customization number.</summary>
     Public Function Results(ByVal main As frmMain) As Dictionary(Of String, String)
         Return main.lstFirmware.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(2).Text, Function(i) i.SubItems(3).Text & "/" & i.SubItems(4).Text)

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>The start on a direct connection, the column sort, the start-up tips and the update offer.</summary>
 Public Class StartTests
     Inherits MainWindowTests
@@ -23,12 +21,11 @@ Public Class StartTests
     Public Sub ColumnClickSortsFlipsAndTheOrderIsRestoredAtTheNextStart()
         Reset()
         main = StartMain()
-        Dim onColumnClick As MethodInfo = GetType(ListView).GetMethod("OnColumnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim custnrs As Func(Of String()) = Function() main.lstFirmware.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToArray()
-        onColumnClick.Invoke(main.lstFirmware, {New ColumnClickEventArgs(1)})
+        ClickColumn(main, 1)
         Assert.Equal({"Generic", "Generic", "Vodafone"}, main.lstFirmware.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
-        onColumnClick.Invoke(main.lstFirmware, {New ColumnClickEventArgs(2)})
-        onColumnClick.Invoke(main.lstFirmware, {New ColumnClickEventArgs(2)})
+        ClickColumn(main, 2)
+        ClickColumn(main, 2)
         Assert.Equal({"1272-0000", "1271-5678", "1270-1234"}, custnrs())
         main.Close()
         main = StartMain()
