@@ -227,7 +227,7 @@ Public Class frmMain
                     listitem = New ListViewItem(dr.Item("country").ToString)
                 End If
                 ' The sub-item order (branding, custnr, version, build, ID, url) must match what
-                ' cmdCheck_Click copies into e1..e6.
+                ' cmdCheck_Click copies into BGInfoInfo.
                 listitem.SubItems.Add(dr.Item("branding").ToString)
                 listitem.SubItems.Add(dr.Item("custnr").ToString)
                 listitem.SubItems.Add("")
@@ -415,10 +415,10 @@ Public Class frmMain
         myCon = s.UnObfuscateString(My.Settings.Anmeldung)
         createConnectionString(myCon)
 
-        ' An empty Host skips the tunnel. Val turns a non-numeric port into 0.
-        If Not Struct_sshServer.Host = "" Then
-            Dim fw As New ForwardedPortLocal("localhost", Struct_sshServer.localport, Struct_sshServer.a, Struct_sshServer.forwardedport)
-            SSHConnect(sshClient, fw, Struct_sshServer.a, Val(Struct_sshServer.sshPort), Struct_sshServer.Host, Struct_sshServer.localport)
+        ' An empty forward host skips the tunnel. Val turns a non-numeric port into 0.
+        If Not Struct_sshServer.forwardhost = "" Then
+            Dim fw As New ForwardedPortLocal("localhost", Struct_sshServer.localport, Struct_sshServer.server, Struct_sshServer.forwardedport)
+            SSHConnect(sshClient, fw, Struct_sshServer.server, Val(Struct_sshServer.sshPort), Struct_sshServer.forwardhost, Struct_sshServer.localport)
         End If
 
 
@@ -565,15 +565,14 @@ Public Class frmMain
         If sender.name <> "cmdFav" Then
             For Each li As ListViewItem In lstFirmware.Items
                 Dim myInfo As New BGInfoInfo
-                myInfo.e0 = li.Text
-                myInfo.e1 = li.SubItems(1).Text
-                myInfo.e2 = li.SubItems(2).Text
-                myInfo.e3 = li.SubItems(3).Text
-                myInfo.e4 = li.SubItems(4).Text
-                myInfo.e5 = li.SubItems(5).Text
-                myInfo.e6 = li.SubItems(6).Text
-                ' e1..e6 follow the column order set in fillListDB: e5 is the xperiadata ID and e6
-                ' the update URL.
+                myInfo.country = li.Text
+                myInfo.branding = li.SubItems(1).Text
+                myInfo.custnr = li.SubItems(2).Text
+                myInfo.version = li.SubItems(3).Text
+                myInfo.build = li.SubItems(4).Text
+                myInfo.id = li.SubItems(5).Text
+                myInfo.url = li.SubItems(6).Text
+                ' The sub-items follow the column order set in fillListDB.
                 myInfo.lvitem = li
                 BGInfoCollection.Add(myInfo)
                 myInfo = Nothing
@@ -583,13 +582,13 @@ Public Class frmMain
 
                 If li.ImageIndex = 0 Then
                     Dim myInfo As New BGInfoInfo
-                    myInfo.e0 = li.Text
-                    myInfo.e1 = li.SubItems(1).Text
-                    myInfo.e2 = li.SubItems(2).Text
-                    myInfo.e3 = li.SubItems(3).Text
-                    myInfo.e4 = li.SubItems(4).Text
-                    myInfo.e5 = li.SubItems(5).Text
-                    myInfo.e6 = li.SubItems(6).Text
+                    myInfo.country = li.Text
+                    myInfo.branding = li.SubItems(1).Text
+                    myInfo.custnr = li.SubItems(2).Text
+                    myInfo.version = li.SubItems(3).Text
+                    myInfo.build = li.SubItems(4).Text
+                    myInfo.id = li.SubItems(5).Text
+                    myInfo.url = li.SubItems(6).Text
                     myInfo.lvitem = li
                     BGInfoCollection.Add(myInfo)
                     myInfo = Nothing
@@ -1095,7 +1094,7 @@ Public Class frmMain
             Try
                 Dim cust As String
 
-                cust = oneItem.e2
+                cust = oneItem.custnr
 
                 ' DownloadFile is called without overwrite, so it fails if the target already
                 ' exists. Deleting the file first keeps each item's download from failing on the
@@ -1111,7 +1110,7 @@ Public Class frmMain
                 If dataonline Then
                     cmdMy.CommandText = "select * from xperiadata where ID =@id"
                     cmdMy.Parameters.Clear()
-                    cmdMy.Parameters.AddWithValue("@id", oneItem.e5)
+                    cmdMy.Parameters.AddWithValue("@id", oneItem.id)
                     dr = cmdMy.ExecuteReader()
 
 
@@ -1127,8 +1126,8 @@ Public Class frmMain
                             myinterval = mydate1 - mydate2
                             If myinterval.TotalMinutes < minutestocheckitemindata Then
                                 okToCheck = False
-                                oneItem.e3 = dr.Item("lastversion").ToString
-                                oneItem.e4 = dr.Item("custbuild").ToString
+                                oneItem.version = dr.Item("lastversion").ToString
+                                oneItem.build = dr.Item("custbuild").ToString
                             Else
                                 okToCheck = True
                             End If
@@ -1144,7 +1143,7 @@ Public Class frmMain
 
 
                 If okToCheck Then
-                    url = oneItem.e6
+                    url = oneItem.url
                     ' URLs ending in &CDFID= still need the customization number appended; any
                     ' other URL is already complete.
                     If url.ToUpper.EndsWith("&CDFID=") Then
@@ -1158,28 +1157,28 @@ Public Class frmMain
                     node = xmlDoc.GetElementsByTagName("swVersion")
                     ' A missing swVersion element makes node(0) Nothing and throws. The outer
                     ' catch then shows "?" and records an error for the row.
-                    oneItem.e3 = node(0).InnerText
+                    oneItem.version = node(0).InnerText
                     Try
                         ' A missing cdfVersion only turns the build into "?"; the check still
                         ' counts as a success and is written back.
                         node = xmlDoc.GetElementsByTagName("cdfVersion")
-                        oneItem.e4 = node(0).InnerText
+                        oneItem.build = node(0).InnerText
                     Catch ex As Exception
-                        oneItem.e4 = "?"
+                        oneItem.build = "?"
                     End Try
                     If dataonline Then
                         ' Now only signals that lastcheck should be updated; updateData stores the
                         ' server's timestamp instead.
-                        updateData(dbConnection, oneItem.e5, Now, oneItem.e3, oneItem.e4)
+                        updateData(dbConnection, oneItem.id, Now, oneItem.version, oneItem.build)
                     End If
                 End If
             Catch myex As Exception
                 ' On any failure the version shows "?" and the build keeps whatever it held
                 ' before.
-                oneItem.e3 = "?"
-                updateError(dbConnection, oneItem.e5)
+                oneItem.version = "?"
+                updateError(dbConnection, oneItem.id)
             End Try
-            SetLabelText_ThreadSafe(lstFirmware, oneItem.lvitem, oneItem.e3, oneItem.e4)
+            SetLabelText_ThreadSafe(lstFirmware, oneItem.lvitem, oneItem.version, oneItem.build)
         Next
         dbConnection.Close()
 

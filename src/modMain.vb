@@ -56,7 +56,7 @@ Module modMain
         Public deviceid As String
     End Structure
 
-    Public useSSSHTunnel As Boolean
+    Public useSSHTunnel As Boolean
     Public sshClient As SshClient
 
     ''' <summary>
@@ -75,25 +75,22 @@ Module modMain
     ''' password from it.
     ''' </summary>
     Public Structure sshServer
-        Public a As String
+        Public server As String
         Public sshPort As String
         Public localport As Integer
         Public forwardedport As Integer
-        Public Host As String
+        Public forwardhost As String
         Public sshpass As String
         Public sshlogin As String
     End Structure
     Public Structure BGInfoInfo
-        Public e0 As String
-        Public e1 As String
-        Public e2 As String
-        Public e3 As String
-        Public e4 As String
-        Public e5 As String
-        Public e6 As String
-        Public e7 As String
-        Public e8 As String
-        Public e9 As String
+        Public country As String
+        Public branding As String
+        Public custnr As String
+        Public version As String
+        Public build As String
+        Public id As String
+        Public url As String
         Public lvitem As ListViewItem
     End Structure
 
@@ -959,19 +956,19 @@ Module modMain
         Return myData
     End Function
     Public Sub createConnectionString(ByVal myString As String)
-        Dim ctant() As String = Nothing
+        Dim fields() As String = Nothing
 
         ' Field 0 picks the mode. A value of 0, or anything Val can't read as a number, means a
         ' direct connection and needs fields 1 to 5. Any other value means the SSH tunnel and
         ' needs fields 1 to 11. Fewer fields raise IndexOutOfRangeException, and a non-numeric
         ' port makes CInt throw; neither is caught here.
-        ctant = myString.Split("°")
-        If Val(ctant(0)) = 0 Then
-            Struct_mySqlServer.database = ctant(2)
-            Struct_mySqlServer.host = ctant(1)
-            Struct_mySqlServer.login = ctant(3)
-            Struct_mySqlServer.password = ctant(4)
-            Struct_mySqlServer.port = CInt(ctant(5))
+        fields = myString.Split("°")
+        If Val(fields(0)) = 0 Then
+            Struct_mySqlServer.database = fields(2)
+            Struct_mySqlServer.host = fields(1)
+            Struct_mySqlServer.login = fields(3)
+            Struct_mySqlServer.password = fields(4)
+            Struct_mySqlServer.port = CInt(fields(5))
             ConnectionString = "server=" & _
                                   Struct_mySqlServer.host & ";User Id=" & _
                                   Struct_mySqlServer.login & ";Password=" & _
@@ -981,21 +978,21 @@ Module modMain
                                   Struct_mySqlServer.port.ToString
             Exit Sub
         End If
-        Struct_mySqlServer.database = ctant(2)
-        Struct_mySqlServer.host = ctant(1)
-        Struct_mySqlServer.login = ctant(3)
-        Struct_mySqlServer.password = ctant(4)
-        Struct_mySqlServer.port = CInt(ctant(5))
+        Struct_mySqlServer.database = fields(2)
+        Struct_mySqlServer.host = fields(1)
+        Struct_mySqlServer.login = fields(3)
+        Struct_mySqlServer.password = fields(4)
+        Struct_mySqlServer.port = CInt(fields(5))
 
-        Struct_sshServer.a = ctant(6)
-        Struct_sshServer.sshPort = ctant(7)
-        Struct_sshServer.Host = ctant(8)
-        Struct_sshServer.forwardedport = CInt(ctant(9))
-        Struct_sshServer.sshlogin = ctant(10)
-        Struct_sshServer.sshpass = ctant(11)
+        Struct_sshServer.server = fields(6)
+        Struct_sshServer.sshPort = fields(7)
+        Struct_sshServer.forwardhost = fields(8)
+        Struct_sshServer.forwardedport = CInt(fields(9))
+        Struct_sshServer.sshlogin = fields(10)
+        Struct_sshServer.sshpass = fields(11)
         ' Field 9 feeds both the forwarded and the local port, so the tunnel listens locally on
         ' the same port number it forwards to.
-        Struct_sshServer.localport = CInt(ctant(9))
+        Struct_sshServer.localport = CInt(fields(9))
 
         ' This string takes the local end of the tunnel, field 9, as its Port. The direct string
         ' above takes the port from field 5.
