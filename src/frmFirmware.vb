@@ -9,10 +9,8 @@ Public Class frmFirmware
 
     Private Sub dataFirmware_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dataFirmware.CellContentClick
         With e
-            ' These indexes follow the column order in the designer's AddRange: 2 is mylink and 5
-            ' is report.
             Select Case .ColumnIndex
-                Case 2
+                Case mylink.Index
                     'url click
                     Dim strURL As String = dataFirmware.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
                     Dim webUri As Uri = Nothing
@@ -22,14 +20,14 @@ Public Class frmFirmware
                         Exit Sub
                     End If
                     System.Diagnostics.Process.Start(webUri.AbsoluteUri)
-                Case 5
+                Case report.Index
                     'report
                     Select Case MsgBox("Do you really want to report that link?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
                         Case MsgBoxResult.No
                             Exit Sub
                         Case MsgBoxResult.Yes
-                            ' The link always comes from column 2 of the clicked row.
-                            Dim link As String = dataFirmware.Rows(e.RowIndex).Cells(2).Value
+                            ' The link always comes from the mylink column of the clicked row.
+                            Dim link As String = dataFirmware.Rows(e.RowIndex).Cells("mylink").Value
                             reportLink(Device, link)
                     End Select
             End Select
