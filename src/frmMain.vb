@@ -664,7 +664,7 @@ Public Class frmMain
         sSQL = "update xperiadata set lasterror=@lasterror where ID = @id"
         cmdMy.Parameters.Clear()
         cmdMy.Parameters.AddWithValue("@lasterror", Nothing)
-        cmdMy.Parameters.AddWithValue("@id", id.ToString)
+        cmdMy.Parameters.AddWithValue("@id", id)
         cmdMy.CommandText = sSQL
         cmdMy.ExecuteNonQuery()
 
@@ -684,7 +684,7 @@ Public Class frmMain
         Try
             Dim sql As String = "select * from xperiadata where ID=@id"
             cmdMy.CommandText = sql
-            cmdMy.Parameters.AddWithValue("@id", id.ToString)
+            cmdMy.Parameters.AddWithValue("@id", id)
             dr = cmdMy.ExecuteReader
             If dr.HasRows Then
                 dr.Read()
@@ -705,7 +705,7 @@ Public Class frmMain
                             sql = "update xperiadata set active=@active where ID = @id"
                             cmdMy.Parameters.Clear()
                             cmdMy.Parameters.AddWithValue("@active", 0)
-                            cmdMy.Parameters.AddWithValue("@id", id.ToString)
+                            cmdMy.Parameters.AddWithValue("@id", id)
                             cmdMy.CommandText = sql
                             cmdMy.ExecuteNonQuery()
                         End If
@@ -721,7 +721,7 @@ Public Class frmMain
                     sql = "update xperiadata set lasterror=@lasterror where ID = @id"
                     cmdMy.Parameters.Clear()
                     cmdMy.Parameters.AddWithValue("@lasterror", Date.UtcNow)
-                    cmdMy.Parameters.AddWithValue("@id", id.ToString)
+                    cmdMy.Parameters.AddWithValue("@id", id)
                     cmdMy.CommandText = sql
                     cmdMy.ExecuteNonQuery()
                 End If
@@ -1033,11 +1033,11 @@ Public Class frmMain
 
 
                 Do While dr.Read()
-                    Dim uml As ToolStripMenuItem = New ToolStripMenuItem()
-                    uml.Text = dr.GetString("linkname")
-                    uml.Tag = dr.GetString("linkurl")
-                    AddHandler uml.Click, New EventHandler(AddressOf mnuItem_Clicked)
-                    Me.ToolsToolStripMenuItem.DropDownItems.Add(uml)
+                    Dim menuItem As ToolStripMenuItem = New ToolStripMenuItem()
+                    menuItem.Text = dr.GetString("linkname")
+                    menuItem.Tag = dr.GetString("linkurl")
+                    AddHandler menuItem.Click, AddressOf mnuItem_Clicked
+                    Me.ToolsToolStripMenuItem.DropDownItems.Add(menuItem)
 
                 Loop
 
@@ -1052,9 +1052,9 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuItem_Clicked(sender As Object, e As EventArgs)
-        Dim uml As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
-        If uml IsNot Nothing Then
-            openWebLink(TryCast(uml.Tag, String))
+        Dim menuItem As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
+        If menuItem IsNot Nothing Then
+            openWebLink(TryCast(menuItem.Tag, String))
         End If
 
     End Sub

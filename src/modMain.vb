@@ -1112,7 +1112,7 @@ Module modMain
             MysqlConn.Close()
             MsgBox("Your report has been sent and will be checked. Thank you very much!", MsgBoxStyle.Information)
         Catch ex As Exception
-            MsgBox(ex.Message & Chr(13) & "Last SQL:" & Chr(13) & MysqlCMD.CommandText, MsgBoxStyle.Critical, "Bullshit....")
+            MsgBox(ex.Message & vbCr & "Last SQL:" & vbCr & MysqlCMD.CommandText, MsgBoxStyle.Critical, "Bullshit....")
         End Try
     End Sub
 End Module
