@@ -391,7 +391,7 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Closes the SSH session opened in Form1_Load.
+    ''' Closes the SSH session opened in frmMain_Load.
     ''' </summary>
     Private Sub frmMain_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
         If Not sshClient Is Nothing Then
@@ -407,7 +407,7 @@ Public Class frmMain
     ''' The splash is painted before the slow start-up work. The connection string and any SSH
     ''' tunnel are set up before initialize and readToolsMenu, which both query the database.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         frmMombi.Show()
         My.Application.DoEvents()
         Dim s As New StringObfuscate
@@ -907,7 +907,7 @@ Public Class frmMain
         fillXperiaData()
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddcust.Click
+    Private Sub cmdAddcust_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddcust.Click
         frmaddCustNr.Text = "Add customization number for " & Device
         frmaddCustNr.ShowDialog()
         If frmaddCustNr.Added Then

@@ -2,7 +2,7 @@ Imports MySql.Data.MySqlClient
 Imports System.Xml
 
 Public Class frmaddCustNr
-    Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBranding.TextChanged
+    Private Sub txtBranding_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBranding.TextChanged
 
     End Sub
 
