@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>Firmware list, Info and Debug menus, links, and the two starts that end the program.</summary>
 Public Class MenuTests
     Inherits MainWindowTests
@@ -264,7 +262,7 @@ Public Class MenuTests
         Reset("UPDATE xperiasettings SET setting='1' WHERE settingname='disableprogram'")
         StartProgram()
         Assert.Equal("XperiaUpdateChecker: Sorry, but this tool is disabled by the developer." & vbCrLf & "Check out the thread on XDA, maybe there is some information...", ChildMessage())
-        ' This Mono's Process.Start throws (NOTES), so the End after it is not reached here.
+        ' This Mono's Process.Start throws, so the End after it is not reached here.
         WaitFor(Function() childLog.ToString().Contains("Couldn't find executable http://forum.xda-developers.com/showthread.php?t=2608983"))
     End Sub
 End Class
